@@ -11,7 +11,7 @@ Module Module1
     Dim nADChannel As Integer
     Dim ADData As Int16
     Dim fVolt As Single
-    Dim ADBuffer(8192) As UInteger
+    Dim ADBuffer(8192) As Integer
     Dim bFirstWait As Boolean
     Dim Index As Integer
     Dim InputRange As Integer
