@@ -129,28 +129,29 @@ BOOL PCI9603_GetDevStatusAD(int hDevice, STATUS_AD *pADStatus)
     return 1;
 }
 
-/* The input of a channel: its place in PCI9603_AD_CODES, or mid-scale 2048. */
-static int input_code(int nChannel)
+/* The input of each channel: its place in PCI9603_AD_CODES, or mid-scale 2048. */
+static void input_codes(int codes[AD_CHANNELS])
 {
     const char *s = getenv("PCI9603_AD_CODES");
     char *end;
     int i;
-    for (i = 0; s && *s; i++) {
+    for (i = 0; i < AD_CHANNELS; i++) codes[i] = 2048;
+    for (i = 0; s && *s && i < AD_CHANNELS; i++) {
         long code = strtol(s, &end, 10);
-        if (i == nChannel) return end == s ? 2048 : (int)(code & 0xFFF);
+        if (end != s) codes[i] = (int)(code & 0xFFF);
         s = strchr(s, ',');
         if (s) s++;
     }
-    return 2048;
 }
 
 BOOL PCI9603_ReadDeviceProAD_Half(int hDevice, int *ADBuffer, int nReadSizeWords, int *nRetSizeWords)
 {
     CARD *c = card(hDevice);
-    int i;
+    int codes[AD_CHANNELS], i;
     if (!c || !c->adStarted || nReadSizeWords < 0) return 0;
+    input_codes(codes);
     for (i = 0; i < nReadSizeWords; i++) {
-        ADBuffer[i] = input_code(c->nextChannel);
+        ADBuffer[i] = codes[c->nextChannel];
         c->nextChannel = c->nextChannel < c->ad.LastChannel ? c->nextChannel + 1 : c->ad.FirstChannel;
     }
     c->adRead += nReadSizeWords;
