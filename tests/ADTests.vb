@@ -5,15 +5,13 @@
 Public Class ADTests
 
     ''' <summary>
-    ''' Starts Sys.exe, types the given lines, and once a row of samples shows (or the program waits
+    ''' Starts Sys.exe with one setting, types the given lines, and once a row of samples shows (or the program waits
     ''' for a key) presses a key. Returns everything printed and the exit code.
     ''' </summary>
-    Private Shared Function Run(settings As String, lines As String, ByRef exitCode As Integer) As String
+    Private Shared Function Run(setting As String, value As String, lines As String, ByRef exitCode As Integer) As String
         Dim start As New ProcessStartInfo("mono", """" & GetType(Module1).Assembly.Location & """") With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
-        For Each setting In settings.Split(";"c)
-            start.EnvironmentVariables(setting.Split("="c)(0)) = setting.Split("="c)(1)
-        Next
+        start.EnvironmentVariables(setting) = value
         Using program = Process.Start(start)
             Dim output As New StringWriter()
             program.StandardInput.Write(lines)
@@ -40,7 +38,7 @@ Public Class ADTests
     <Fact>
     Public Sub ReadsTheFourChannelsInMillivoltsUntilAKey()
         Dim exitCode As Integer
-        Dim output = Run("PCI9603_AD_CODES=0,2048,4095,1024", "9" & vbLf & "0" & vbLf, exitCode)
+        Dim output = Run("PCI9603_AD_CODES", "0,2048,4095,1024", "9" & vbLf & "0" & vbLf, exitCode)
 
         Assert.Equal(2, output.Split({"Please Select Input Range[0-3]:"}, StringSplitOptions.None).Length - 1)
         Assert.Equal("CH0=-10000 CH1=0 CH2=9995.12 CH3=-5000", FirstRow(output))
@@ -53,13 +51,13 @@ Public Class ADTests
     <InlineData("3", "CH0=0 CH1=5000 CH2=9997.56 CH3=2500")>
     Public Sub ScalesEachInputRange(range As String, row As String)
         Dim exitCode As Integer
-        Assert.Equal(row, FirstRow(Run("PCI9603_AD_CODES=0,2048,4095,1024", range & vbLf, exitCode)))
+        Assert.Equal(row, FirstRow(Run("PCI9603_AD_CODES", "0,2048,4095,1024", range & vbLf, exitCode)))
     End Sub
 
     <Fact>
     Public Sub WithoutACardSaysSoAndEndsAtAKey()
         Dim exitCode As Integer
-        Dim output = Run("PCI9603_CARDS=0", "", exitCode)
+        Dim output = Run("PCI9603_CARDS", "0", "", exitCode)
 
         Assert.StartsWith("CreateDevice error", output)
         Assert.DoesNotContain("Please Select", output)
