@@ -35,7 +35,7 @@ Public Class Form1
     Private Sub Button_OutPut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_OutPut.Click
 
         ' Output is locked until Stop, so a second click cannot open the card again while it is
-        ' still held.
+        ' still held. A failure below that leaves no card held unlocks it again.
         Button_OutPut.Enabled = False
         Button_Stop.Enabled = True
 
@@ -53,6 +53,8 @@ Public Class Form1
         If hDevice = -1 Then
 
             MsgBox("Create Device Error...")
+            Button_OutPut.Enabled = True
+            Button_Stop.Enabled = False
             Exit Sub
         End If
 
@@ -92,6 +94,9 @@ Public Class Form1
 
             MsgBox("PCI9603_InitDeviceDA Error")
             PCI9603_ReleaseDevice(hDevice)
+            Button_OutPut.Enabled = True
+            Button_Stop.Enabled = False
+            Exit Sub
         End If
 
         SegmentAddr = 0
@@ -244,6 +249,9 @@ Public Class Form1
 
             MsgBox("WriteDeviceBulkDA Error!")
             PCI9603_ReleaseDevice(hDevice)
+            Button_OutPut.Enabled = True
+            Button_Stop.Enabled = False
+            Exit Sub
         End If
 
         ' ********** Enable that card
@@ -292,6 +300,12 @@ Public Class Form1
         End If
 
         PCI9603_ReleaseDevice(hDevice)
+    End Sub
+
+    Private Sub Form1_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+
+        ' Closing the panel while the card is held releases it as Stop does.
+        If Button_Stop.Enabled Then Button_Stop_Click(sender, e)
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

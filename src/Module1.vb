@@ -126,7 +126,6 @@ Stop_Acquisition:
         ' handle.
         If PCI9603.PCI9603_ReleaseDeviceAD(hDevice) = False Then                '停止AD采集
             Console.WriteLine("PCI9603_ReleaseDeviceAD Error..")
-            Exit Sub
         End If
         If PCI9603.PCI9603_ReleaseDevice(hDevice) = False Then                 '释放设备，关闭设备
             Console.WriteLine("PCI9603_ReleaseDevice Error...")
@@ -142,8 +141,14 @@ Loop1:
         Console.WriteLine("3.  0V   ～ +10V")       '单极性
         Console.Write("Please Select Input Range[0-3]:")
         Dim Select_Range As Integer
-        Select_Range = Console.ReadLine()
-        ' An out-of-range number shows the menu again.
+        Try
+            Select_Range = Console.ReadLine()
+        Catch ex As InvalidCastException
+            GoTo Loop1
+        Catch ex As OverflowException
+            GoTo Loop1
+        End Try
+        ' An answer that is no number, or an out-of-range number, shows the menu again.
         If (Select_Range < 0 Or Select_Range > 3) Then GoTo Loop1
         Return Select_Range
     End Function

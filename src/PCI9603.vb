@@ -356,7 +356,7 @@ Module PCI9603
     '----------------------------------------------------------------------------------------
     Declare Function PCI9603_WriteDeviceOneDA Lib "PCI9603" (ByVal hDevice As Integer, ByVal ulDataCode As Integer, ByVal nDAChannel As Integer) As Boolean
     Declare Function PCI9603_StartCalibration Lib "PCI9603" (ByVal hDevice As Integer) As Boolean
-    Declare Function PCI9603_GetDACalibration Lib "PCI9603" (ByVal hDevice As Integer, ByVal OutputRange As Integer, ByVal CalMode As Integer, ByVal pCalData As Integer, ByVal nDAChannel As Integer) As Boolean
+    Declare Function PCI9603_GetDACalibration Lib "PCI9603" (ByVal hDevice As Integer, ByVal OutputRange As Integer, ByVal CalMode As Integer, ByRef pCalData As Integer, ByVal nDAChannel As Integer) As Boolean
     Declare Function PCI9603_SetDACalibration Lib "PCI9603" (ByVal hDevice As Integer, ByVal OutputRange As Integer, ByVal CalMode As Integer, ByVal CalData As Integer, ByVal nDAChannel As Integer) As Boolean
     Declare Function PCI9603_StopCalibration Lib "PCI9603" (ByVal hDevice As Integer) As Boolean
     Declare Function PCI9603_SaveParaDA Lib "PCI9603" (ByVal hDevice As Integer, ByRef pDAPara As PCI9603_PARA_DA, ByVal nDAChannel As Integer) As Boolean
@@ -379,30 +379,30 @@ Module PCI9603
     '----------------------------------------------------------------------------------------
     Declare Function PCI9603_GetDeviceAddr Lib "PCI9603" (ByVal hDevice As Integer, ByRef MemCPLDBase As Integer, ByRef MemADBuffer As Integer, ByRef MemDA0Buffer As Integer, ByRef MemDA1Buffer As Integer, ByVal RegisterID As Integer) As Boolean
     Declare Function PCI9603_GetDeviceBar Lib "PCI9603" (ByVal hDevice As Integer, ByRef pulPCIBar As UInt32) As Boolean
-    Declare Function PCI9603_GetDevVersion Lib "PCI9603" (ByVal hDevice As Integer, ByVal pulFmwVersion As UInt32, ByVal pulDriverVersion As UInt32) As Boolean
+    Declare Function PCI9603_GetDevVersion Lib "PCI9603" (ByVal hDevice As Integer, ByRef pulFmwVersion As UInt32, ByRef pulDriverVersion As UInt32) As Boolean
     Declare Function PCI9603_WriteRegisterByte Lib "PCI9603" (ByVal hDevice As Integer, ByVal LinearAddr As UInt32, ByVal OffsetBytes As UInt32, ByVal Value As Byte) As Boolean
     Declare Function PCI9603_WriteRegisterWord Lib "PCI9603" (ByVal hDevice As Integer, ByVal LinearAddr As UInt32, ByVal OffsetBytes As UInt32, ByVal Value As Integer) As Boolean
     Declare Function PCI9603_WriteRegisterULong Lib "PCI9603" (ByVal hDevice As Integer, ByVal LinearAddr As UInt32, ByVal OffsetBytes As UInt32, ByVal Value As Integer) As Boolean
-    Declare Function PCI9603_ReadRegisterByte Lib "PCI9603" (ByVal hDevice As Integer, ByVal LinearAddr As UInt32, ByVal OffsetBytes As UInt32) As Boolean
-    Declare Function PCI9603_ReadRegisterWord Lib "PCI9603" (ByVal hDevice As Integer, ByVal LinearAddr As UInt32, ByVal OffsetBytes As UInt32) As Boolean
-    Declare Function PCI9603_ReadRegisterULong Lib "PCI9603" (ByVal hDevice As Integer, ByVal LinearAddr As UInt32, ByVal OffsetBytes As UInt32) As Boolean
+    Declare Function PCI9603_ReadRegisterByte Lib "PCI9603" (ByVal hDevice As Integer, ByVal LinearAddr As UInt32, ByVal OffsetBytes As UInt32) As Byte
+    Declare Function PCI9603_ReadRegisterWord Lib "PCI9603" (ByVal hDevice As Integer, ByVal LinearAddr As UInt32, ByVal OffsetBytes As UInt32) As UInt16
+    Declare Function PCI9603_ReadRegisterULong Lib "PCI9603" (ByVal hDevice As Integer, ByVal LinearAddr As UInt32, ByVal OffsetBytes As UInt32) As UInt32
     Declare Function PCI9603_WritePortByte Lib "PCI9603" (ByVal hDevice As Integer, ByVal nPort As UInt32, ByVal Value As Byte) As Boolean
     Declare Function PCI9603_WritePortWord Lib "PCI9603" (ByVal hDevice As Integer, ByVal nPort As UInt32, ByVal Value As Integer) As Boolean
     Declare Function PCI9603_WritePortULong Lib "PCI9603" (ByVal hDevice As Integer, ByVal nPort As UInt32, ByVal Value As UInt32) As Boolean
     Declare Function PCI9603_ReadPortByte Lib "PCI9603" (ByVal hDevice As Integer, ByVal nPort As UInt32) As Byte
-    Declare Function PCI9603_ReadPortWord Lib "PCI9603" (ByVal hDevice As Integer, ByVal nPort As UInt32) As Boolean
-    Declare Function PCI9603_ReadPortULong Lib "PCI9603" (ByVal hDevice As Integer, ByVal nPort As UInt32) As Boolean
+    Declare Function PCI9603_ReadPortWord Lib "PCI9603" (ByVal hDevice As Integer, ByVal nPort As UInt32) As UInt16
+    Declare Function PCI9603_ReadPortULong Lib "PCI9603" (ByVal hDevice As Integer, ByVal nPort As UInt32) As UInt32
 
     '----------------------------------------------------------------------------------------
     '   File control function
     '----------------------------------------------------------------------------------------
-    Declare Function PCI9603_CreateFileObject Lib "PCI9603" (ByVal hDevice As Integer, ByVal strFileName As Integer, ByVal Mode As Integer) As Boolean
+    Declare Function PCI9603_CreateFileObject Lib "PCI9603" (ByVal hDevice As Integer, ByVal strFileName As String, ByVal Mode As Integer) As Integer
     Declare Function PCI9603_WriteFile Lib "PCI9603" (ByVal hFileObject As Integer, ByVal pDataBuffer As Integer, ByVal nWriteSizeBytes As Integer) As Boolean
     Declare Function PCI9603_ReadFile Lib "PCI9603" (ByVal hFileObject As Integer, ByVal pDataBuffer As Integer, ByVal nOffsetBytes As Integer, ByVal nReadSizeBytes As Integer) As Boolean
     Declare Function PCI9603_SetFileOffset Lib "PCI9603" (ByVal hFileObject As Integer, ByVal nOffsetBytes As Integer) As Boolean
-    Declare Function PCI9603_GetFileLength Lib "PCI9603" (ByVal hFileObject As Integer) As Boolean
+    Declare Function PCI9603_GetFileLength Lib "PCI9603" (ByVal hFileObject As Integer) As Integer
     Declare Function PCI9603_ReleaseFile Lib "PCI9603" (ByVal hFileObject As Integer) As Boolean
-    Declare Function PCI9603_GetDiskFreeBytes Lib "PCI9603" (ByVal strDiskName As Integer) As Boolean
+    Declare Function PCI9603_GetDiskFreeBytes Lib "PCI9603" (ByVal strDiskName As String) As Long
 
     '----------------------------------------------------------------------------------------
     '   Other control function use in Windows system

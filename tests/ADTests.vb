@@ -38,9 +38,9 @@ Public Class ADTests
     <Fact>
     Public Sub ReadsTheFourChannelsInMillivoltsUntilAKey()
         Dim exitCode As Integer
-        Dim output = Run("PCI9603_AD_CODES", "0,2048,4095,1024", "9" & vbLf & "0" & vbLf, exitCode)
+        Dim output = Run("PCI9603_AD_CODES", "0,2048,4095,1024", vbLf & "abc" & vbLf & "9" & vbLf & "0" & vbLf, exitCode)
 
-        Assert.Equal(2, output.Split({"Please Select Input Range[0-3]:"}, StringSplitOptions.None).Length - 1)
+        Assert.Equal(4, output.Split({"Please Select Input Range[0-3]:"}, StringSplitOptions.None).Length - 1)
         Assert.Equal("CH0=-10000 CH1=0 CH2=9995.12 CH3=-5000", FirstRow(output))
         Assert.Equal(0, exitCode)
     End Sub

@@ -66,7 +66,9 @@ Public Class DATests
         Using panel = ShownPanel()
             panel.ComboBox_DACH.SelectedIndex = -1
             panel.ComboBox_DACH.Text = "7"
-            Assert.Contains("PCI9603_InitDeviceDA Error", Click(panel.Button_OutPut))
+            Assert.Equal({"PCI9603_InitDeviceDA Error"}, Click(panel.Button_OutPut))
+            Assert.True(panel.Button_OutPut.Enabled)
+            Assert.False(panel.Button_Stop.Enabled)
         End Using
     End Sub
 End Class
