@@ -1,5 +1,3 @@
-Imports PCI9603
-
 ''' <summary>
 ''' Test panel for one analog-output channel: Output opens the card, loads five square-wave segments
 ''' and starts by software trigger; Stop releases everything.
