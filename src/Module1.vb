@@ -93,7 +93,7 @@ Module Module1
 
                 ' Only the low 12 bits hold the sample code, 0 to 4095, so the upper bits are
                 ' masked off before scaling.
-                ADData = Convert.ToUInt16(ADBuffer(Index) And &HFFF)
+                ADData = ADBuffer(Index) And &HFFF
                 Select Case InputRange
                     Case 0
                         ' Bipolar scaling to millivolts: code 0 gives -10000, code 2048 gives 0,
