@@ -33,21 +33,21 @@ Module Module1
         ''首先确定输入量程
         InputRange = SelectInputRange()
         ''设定AD参数
-        ADPara.ADMode = 0   '连续AD方式
+        ADPara.ADMode = PCI9603.PCI9603_ADMODE_SEQUENCE   '连续AD方式
         ADPara.FirstChannel = 0                                    '从通道0开始采样
         ADPara.LastChannel = 3                                   '到通道3
         ADPara.Frequency = 10000                                    '10K Hz的采样速率
         ADPara.GroupInterval = 50                                  '采样组间间隔
         ADPara.LoopsOfGroup = 1
-        ADPara.Gains = 0                                           '0相当于增益设置为1，1为增益为10
+        ADPara.Gains = PCI9603.PCI9603_GAINS_1MULT                 '0相当于增益设置为1，1为增益为10
         ADPara.InputRange = InputRange
-        ADPara.TriggerMode = 0                                     'The acquisition begins immediately when call PCI9603_StartDeviceAD
-        ADPara.TriggerSource = 1                                    'PCI9603 don't support TriggerSource 
-        ADPara.TriggerType = 0                                   '上升边缘触发
+        ADPara.TriggerMode = PCI9603.PCI9603_TRIGMODE_SOFT         'The acquisition begins immediately when call PCI9603_StartDeviceAD
+        ADPara.TriggerSource = PCI9603.PCI9603_TRIGSRC_ATR_AD       'PCI9603 don't support TriggerSource 
+        ADPara.TriggerType = PCI9603.PCI9603_TRIGTYPE_EDGE       '上升边缘触发
         ADPara.TriggerDir = 0                                      '正方向
         ADPara.TrigWindow = 40
-        ADPara.ClockSource = 0                                     '使用内部的时钟
-        ADPara.bClockOutput = 0
+        ADPara.ClockSource = PCI9603.PCI9603_CLOCKSRC_IN           '使用内部的时钟
+        ADPara.bClockOutput = PCI9603.PCI9603_CLOCKOUT_DISABLE
 
         fSuccess = PCI9603.PCI9603_InitDeviceAD(hDevice, ADPara)     'AD初始化
         If fSuccess = False Then
@@ -95,15 +95,15 @@ Module Module1
                 ' masked off before scaling.
                 ADData = ADBuffer(Index) And &HFFF
                 Select Case InputRange
-                    Case 0
+                    Case PCI9603.PCI9603_INPUT_N10000_P10000mV
                         ' Bipolar scaling to millivolts: code 0 gives -10000, code 2048 gives 0,
                         ' and code 4095 gives about 9995.12.
                         fVolt = (ADData * 20000 / 4096.0 - 10000.0)
-                    Case 1
+                    Case PCI9603.PCI9603_INPUT_N5000_P5000mV
                         fVolt = (ADData * 10000 / 4096.0 - 5000.0)
-                    Case 2
+                    Case PCI9603.PCI9603_INPUT_N2500_P2500mV
                         fVolt = (ADData * 5000 / 4096.0 - 2500.0)
-                    Case 3
+                    Case PCI9603.PCI9603_INPUT_0_P10000mV
                         ' The unipolar range has no offset, so code 2048 gives 5000 mV.
                         fVolt = ADData * 10000 / 4096.0
                 End Select
