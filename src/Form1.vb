@@ -43,12 +43,12 @@ Public Class Form1
         SegmentIdx = 0
         nDAChannel = 0
         SegmentCount = 1
-        hDevice = -1
+        hDevice = INVALID_HANDLE_VALUE
 
         ' ********** 1. Open the device
         hDevice = PCI9603_CreateDevice(DeviceID)
 
-        If hDevice = -1 Then
+        If hDevice = INVALID_HANDLE_VALUE Then
 
             MsgBox("Create Device Error...")
             Button_OutPut.Enabled = True
@@ -58,13 +58,13 @@ Public Class Form1
 
         ' ********** 2.Init Parameter
         ' AO parameter
-        DAPara.OutputRange = 2
+        DAPara.OutputRange = PCI9603_OUTPUT_N10000_P10000mV
         DAPara.Frequency = 100000
         DAPara.LoopCount = 0
-        DAPara.TriggerSource = 0
-        DAPara.TriggerMode = 1
-        DAPara.TriggerDir = 1
-        DAPara.ClockSource = 0
+        DAPara.TriggerSource = PCI9603_TRIGSRC_SOFT_DA
+        DAPara.TriggerMode = PCI9603_TRIGMODE_CONTINUOUS
+        DAPara.TriggerDir = PCI9603_TRIGDIR_POSITIVE
+        DAPara.ClockSource = PCI9603_CLOCKSRC_IN
 
         SegmentCount = 5
 
